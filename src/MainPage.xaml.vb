@@ -9,6 +9,7 @@ Imports Windows.UI.Popups
 '''</summary>
 Public NotInheritable Class MainPage
     Inherits Page
+    Private ReadOnly hc As New HttpClient()
 
     Public Sub New()
         InitializeComponent()
@@ -24,13 +25,19 @@ Public NotInheritable Class MainPage
         End If
 
         Dim url As String = "http://api.postalcode.jp/v1/zipsearch?word={0}&format=xml"
-        Dim address As String = String.Format(url, TextBox1.Text)
-        Dim hc As New HttpClient()
+        Dim address As String = String.Format(url, Uri.EscapeDataString(TextBox1.Text))
         Dim response As String
-        response = Await hc.GetStringAsync(New Uri(address, UriKind.Absolute))
-
-        Dim info2 As XElement
-        info2 = XElement.Parse(response)
+        Dim info2 As XElement = Nothing
+        Try
+            response = Await hc.GetStringAsync(New Uri(address, UriKind.Absolute))
+            info2 = XElement.Parse(response)
+        Catch ex As Exception
+            response = ex.Message
+        End Try
+        If info2 Is Nothing Then
+            Await New MessageDialog(response).ShowAsync()
+            Exit Sub
+        End If
 
         ' List<>型 を使用する時は using System.Collections.Genericが必要
         Dim result2 As List(Of AddressInfo) = New List(Of AddressInfo)

@@ -29,5 +29,7 @@ Public Class MainPageTests
     <Fact>
     Public Sub FindListsMatchingAddresses()
         Assert.Equal("100-0001 東京都 千代田区 千代田" & vbLf & "100-0005 東京都 千代田区 丸の内" & vbLf, Run("千代田区" & vbLf))
+        HttpClient.DefaultProxy = New WebProxy("http://127.0.0.1:1")
+        Assert.NotEmpty(Run("千代田区" & vbLf))
     End Sub
 End Class
