@@ -45,7 +45,7 @@ Public NotInheritable Class MainPage
         result2.Clear()
         ' Descendants matches address elements at any depth; with none, the empty list replaces
         ' any earlier results.
-        For Each value As XElement In From node In info2.Descendants("address")
+        For Each value As XElement In info2.Descendants("address")
             ' Each zipcode needs at least seven characters; "1000001" becomes "100-0001".
             result2.Add(New AddressInfo() With {
                              .zipcode = value.Element("zipcode").Value.Substring(0, 3) + "-" + value.Element("zipcode").Value.Substring(3, 4),
