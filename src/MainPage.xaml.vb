@@ -19,8 +19,7 @@ Public NotInheritable Class MainPage
         ' Only an exactly empty string is rejected; whitespace-only text is still sent as the
         ' search word.
         If TextBox1.Text = String.Empty Then
-            Dim msg = New Windows.UI.Popups.MessageDialog("住所を入力してください。")
-            Await msg.ShowAsync()
+            Await New MessageDialog("住所を入力してください。").ShowAsync()
             Exit Sub
         End If
 
