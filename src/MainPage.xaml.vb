@@ -41,7 +41,6 @@ Public NotInheritable Class MainPage
         ' List<>型 を使用する時は using System.Collections.Genericが必要
         Dim result2 As List(Of AddressInfo) = New List(Of AddressInfo)
 
-        result2.Clear()
         ' Descendants matches address elements at any depth; with none, the empty list replaces
         ' any earlier results.
         For Each value As XElement In info2.Descendants("address")
